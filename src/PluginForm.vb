@@ -333,7 +333,7 @@ Friend Class PluginForm
                                 lbl = New Label
                                 With lbl
                                     .Location = New Point(30 + port * 110, 13 + pin * 22)
-                                    .Size = New Size(90, 13)
+                                    .Size = New Size(90, 16)
                                     .Text = ItemArr(2)
                                 End With
                                 tpIOFn.Controls.Add(lbl)
@@ -736,7 +736,7 @@ Friend Class PluginForm
         SetPinInfo(Section, "SpindlePWMoutport", "SpindlePWMoutpin", "SpindlePWMoutpinnegate", "SpindlePWM")
         SetPinInfo(Section, "SpindlePWMdirport", "SpindlePWMdirpin", "SpindlePWMdirpinnegate", "SpindlePWMDir")
         SetPinInfo(Section, "Spindlestepport", "Spindlesteppin", "Spindlesteppinnegate", "SpindleStep")
-        SetPinInfo(Section, "Spindledirport", "Spindledirpin", "Spindledirpinnegate", "SpindleStep")
+        SetPinInfo(Section, "Spindledirport", "Spindledirpin", "Spindledirpinnegate", "SpindleDir")
         SetPinInfo(Section, "EncoderAport", "EncoderApin", "Nonegate", "SpindleEncA")
         SetPinInfo(Section, "EncoderBport", "EncoderBpin", "Nonegate", "SpindleEncB")
         SetPinInfo(Section, "M3relayport", "M3relaypin", "M3relaypinnegate", "M3Relay")
