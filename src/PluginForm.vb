@@ -69,6 +69,7 @@ Friend Class PluginForm
         ' The saved position is only used if its top-left corner lies in the primary screen's
         ' working area.
         If System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Contains(WP) Then
+            Me.StartPosition = FormStartPosition.Manual
             Me.Location = WP
         End If
         ' Setting the minimum and maximum to the same size fixes the window size.
