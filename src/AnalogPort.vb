@@ -8,7 +8,7 @@ Public Class AnalogPort
     Inherits UserControl
 
     Private InValue(), InInfo(), OutValue(), OutInfo() As Label
-    Private Warnings As New Label With {.AutoSize = True, .ForeColor = Color.Red, .MaximumSize = New Size(432, 0)}
+    Private Warnings As New Label With {.Name = "Warnings", .AutoSize = True, .ForeColor = Color.Red, .MaximumSize = New Size(432, 0)}
 
     Protected Sub CreateChannels(ByVal inputs As Integer, ByVal outputs As Integer, ByVal inname As String, ByVal outname As String)
         Dim top As Integer = CreateGroup("Inputs", 0, inputs, inname, InValue, InInfo)
@@ -25,7 +25,7 @@ Public Class AnalogPort
         Dim group As New GroupBox With {.Text = title, .Location = New Point(0, top), .Size = New Size(432, 26 + count * 20)}
         ReDim values(count), infos(count)
         For ch As Integer = 1 To count
-            values(ch) = New Label With {.Text = "0", .Location = New Point(110, ch * 20), .Size = New Size(60, 16), .TextAlign = ContentAlignment.MiddleRight}
+            values(ch) = New Label With {.Name = title & ch, .Text = "0", .Location = New Point(110, ch * 20), .Size = New Size(60, 16), .TextAlign = ContentAlignment.MiddleRight}
             infos(ch) = New Label With {.Location = New Point(180, ch * 20), .Size = New Size(244, 16), .AutoEllipsis = True}
             group.Controls.AddRange(New Control() {New Label With {.Text = name & ch, .Location = New Point(8, ch * 20), .Size = New Size(100, 16)}, values(ch), infos(ch)})
         Next
