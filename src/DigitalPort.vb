@@ -25,7 +25,7 @@ Public Class DigitalPort
         For pin As Integer = 1 To count
             LED(pin) = New PictureBox With {.Name = "LED" & pin, .Size = New Size(16, 16), .Image = My.Resources.LEDOff}
             Num(pin) = New Label With {.Size = New Size(26, 16), .TextAlign = ContentAlignment.MiddleRight}
-            Info(pin) = New Label With {.Size = New Size(380, 16), .TextAlign = ContentAlignment.MiddleLeft, .AutoEllipsis = True}
+            Info(pin) = New Label With {.Name = "Info" & pin, .Size = New Size(380, 16), .TextAlign = ContentAlignment.MiddleLeft, .AutoEllipsis = True}
             DefaultInfo(pin) = ""
             Controls.AddRange(New Control() {LED(pin), Num(pin), Info(pin)})
         Next
