@@ -9,15 +9,15 @@ Public Class Entry
         Public functionname As String
     End Class
 
-    Public ProfileFile As String
+    Private ProfileFile As String
     Private Profile As Model.IniData
     Private ProfileTime As Date
 
     ' The machine state: LED and field numbers with their values, and the function lists.
     Public LEDs As New Dictionary(Of Integer, Boolean)
     Public Fields As New Dictionary(Of Integer, String)
-    Public Buttons As New List(Of Functionproperties)
-    Public LEDnames As New List(Of Functionproperties)
+    Private Buttons As New List(Of Functionproperties)
+    Private LEDnames As New List(Of Functionproperties)
     Public Jogdisabled As Boolean = False
 
     Public Sub New(ByVal ProfileFile As String, ByVal StateFile As String)
