@@ -53,12 +53,12 @@ Public Class DigitalPort
 
     Protected Sub Arrange()
         For pin As Integer = 1 To LED.Length - 1
-            Dim y As Integer = (PinNumber(pin) - 1) * 16
-            Num(pin).Text = PinNumber(pin).ToString
-            LED(pin).Location = New Point(0, y)
-            Num(pin).Location = New Point(16, y)
-            Info(pin).Location = New Point(46, y)
-            LED(pin).Visible = PinNumber(pin) > 0 And Not Hidden(pin)
+            Dim number As Integer = PinNumber(pin)
+            Num(pin).Text = number.ToString
+            LED(pin).Location = New Point(0, (number - 1) * 16)
+            Num(pin).Location = New Point(16, (number - 1) * 16)
+            Info(pin).Location = New Point(46, (number - 1) * 16)
+            LED(pin).Visible = number > 0 And Not Hidden(pin)
             Num(pin).Visible = LED(pin).Visible
             Info(pin).Visible = LED(pin).Visible
         Next
