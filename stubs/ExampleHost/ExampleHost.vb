@@ -18,8 +18,9 @@ Module ExampleHost
             Sub()
                 Dim stateTime As Date = IO.File.GetLastWriteTimeUtc(state)
                 Do
-                    If IO.File.GetLastWriteTimeUtc(state) <> stateTime Then
-                        stateTime = IO.File.GetLastWriteTimeUtc(state)
+                    Dim stamp As Date = IO.File.GetLastWriteTimeUtc(state)
+                    If stamp <> stateTime Then
+                        stateTime = stamp
                         UC.Loadstate(state)
                     End If
                     plugin.Loop_event()

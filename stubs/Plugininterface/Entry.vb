@@ -68,8 +68,9 @@ Public Class Entry
     ''' A key of the current profile, read again from the file whenever the file has changed.
     ''' </summary>
     Public Function Readkey(ByVal section As String, ByVal key As String, ByVal defaultvalue As String) As String
-        If IO.File.GetLastWriteTimeUtc(ProfileFile) <> ProfileTime Then
-            ProfileTime = IO.File.GetLastWriteTimeUtc(ProfileFile)
+        Dim stamp As Date = IO.File.GetLastWriteTimeUtc(ProfileFile)
+        If stamp <> ProfileTime Then
+            ProfileTime = stamp
             Profile = ReadIni(ProfileFile)
         End If
         Return If(Keys(Profile, section)(key), defaultvalue)
