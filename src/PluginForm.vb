@@ -124,7 +124,7 @@ Friend Class PluginForm
             System.Threading.Thread.Sleep(10)
         End While
         MustClose = True
-        Me.Close()
+        Me.Invoke(New MethodInvoker(AddressOf Me.Close))
     End Sub
 
     ''' <summary>
@@ -177,6 +177,10 @@ Friend Class PluginForm
     Private Sub btnResetFnM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResetFnM.Click
         PluginMain.FormIsReady = False
         ResetFnMonitor()
+        ' Clear does not dispose the removed controls, so their handles are released here.
+        For Each ctl As Control In tpIOFn.Controls.Cast(Of Control).ToArray
+            ctl.Dispose()
+        Next
         tpIOFn.Controls.Clear()
         LoadFnMonitor()
         PluginMain.FormIsReady = True

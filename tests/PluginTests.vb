@@ -49,7 +49,13 @@ Public Class PluginTests
     Public Sub CloseSavesThePlaceAndTheColumnsForTheNextStart()
         Using host As New TestHost("UC100", settings:="[FunctionMonitor]" & vbLf & "Column2=I,38,Mine|O,50,Out, M3" & vbLf)
             host.OnUI(Sub() host.Form.Location = New Point(40, 30))
-            host.Close()
+            ' As under a debugger, a call on the window from another thread throws.
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                host.Close()
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
         End Using
         Dim saved As String = IO.File.ReadAllText(TestHost.IniFileName)
         Assert.Contains("WindowPos=40,30", saved)
